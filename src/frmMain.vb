@@ -241,6 +241,8 @@ Public Class frmMain
             'unable to parse Polyline
             Return False
         Else
+            ' A closed polyline repeats its first node at the end, giving the closing segment.
+            If bIsClosed Then dPTs.Add(dPTs(0))
             If chkNodes.Checked Then SimplifyArray(dPTs)
             OutputString(sw, iPtNum, iStrNum, dPTs, sLayer)
             Return True
@@ -275,9 +277,9 @@ Public Class frmMain
             If sCode = "5" And sHandle = "" Then sHandle = sValue
             If sCode = "0" Then
                 If bGetVertex Then
-                    ' A vertex is kept only when X and Y are both nonzero, which also drops any
-                    ' header point left at zero.
-                    If Not dPT.X = 0 And Not dPT.Y = 0 Then
+                    ' A vertex is dropped only when X and Y are both zero, as the header point left
+                    ' at zero is.
+                    If Not (dPT.X = 0 And dPT.Y = 0) Then
                         dPTs.Add(dPT)
                         dPT = New dPT3d
                     End If
@@ -294,6 +296,8 @@ Public Class frmMain
             'unable to parse Polyline
             Return False
         Else
+            ' A closed polyline repeats its first node at the end, giving the closing segment.
+            If bIsClosed Then dPTs.Add(dPTs(0))
             If chkNodes.Checked Then SimplifyArray(dPTs)
             OutputString(sw, iPtNum, iStrNum, dPTs, sLayer)
             Return True
@@ -305,7 +309,7 @@ Public Class frmMain
         Dim sOutFile As String
         Dim sLine As String
         Dim sr As StreamReader
-        Dim sw As StreamWriter
+        Dim sw As StreamWriter = Nothing
         Dim bSec As Boolean
         Dim iFilePos As Int32
         Dim iPTcnt As Int32 = 0
@@ -321,49 +325,52 @@ Public Class frmMain
 
         sOutFile = Path.ChangeExtension(sDXFfile, IIf(_bProduceJFL, ".JFL", ".CSV"))
         sr = New StreamReader(sDXFfile)
-        sw = New StreamWriter(sOutFile)
+        Try
+            sw = New StreamWriter(sOutFile)
 
-        lblResults.Visible = False
+            lblResults.Visible = False
 
-        bSec = False
-        lblProgressTitle.Text = "Import Progress"
-        ProgressBar.Maximum = CInt(GetFileLength(sDXFfile))
+            bSec = False
+            lblProgressTitle.Text = "Import Progress"
+            ProgressBar.Maximum = CInt(GetFileLength(sDXFfile))
 
-        Do
-            sLine = sr.ReadLine
-            If sLine Is Nothing Then Exit Do
-            ' Entity names are only matched between an ENTITIES line and the following ENDSEC.
-            If Not bSec Then
-                If sLine.Trim.ToUpper = "ENTITIES" Then
-                    bSec = True
+            Do
+                sLine = sr.ReadLine
+                If sLine Is Nothing Then Exit Do
+                ' Entity names are only matched between an ENTITIES line and the following ENDSEC.
+                If Not bSec Then
+                    If sLine.Trim.ToUpper = "ENTITIES" Then
+                        bSec = True
+                    End If
+                Else
+                    Dim sLayer As String = ""
+                    If sLine.Trim.ToUpper = "POINT" Then
+                        If chkPoints.Checked Then ConvertSingleDXFPoint(iPTcnt, sr, sw)
+                    ElseIf sLine.Trim.ToUpper = "CIRCLE" Then
+                        If chkCircles.Checked Then ConvertSingleDXFCircle(iPTcnt, sr, sw)
+                    ElseIf sLine.Trim.ToUpper = "LWPOLYLINE" Then
+                        If chkPolyLines.Checked Then ConvertSingleDXFLWPolyLine(iPTcnt, iSTRcnt, sr, sw)
+                    ElseIf sLine.Trim.ToUpper = "POLYLINE" Then
+                        If chkPolyLines.Checked Then ConvertSingleDXFPolyLine(iPTcnt, iSTRcnt, sr, sw)
+                    ElseIf sLine.Trim.ToUpper = "ENDSEC" Then
+                        bSec = False
+                    End If
                 End If
-            Else
-                Dim sLayer As String = ""
-                If sLine.Trim.ToUpper = "POINT" Then
-                    If chkPoints.Checked Then ConvertSingleDXFPoint(iPTcnt, sr, sw)
-                ElseIf sLine.Trim.ToUpper = "CIRCLE" Then
-                    If chkCircles.Checked Then ConvertSingleDXFCircle(iPTcnt, sr, sw)
-                ElseIf sLine.Trim.ToUpper = "LWPOLYLINE" Then
-                    If chkPolyLines.Checked Then ConvertSingleDXFLWPolyLine(iPTcnt, iSTRcnt, sr, sw)
-                ElseIf sLine.Trim.ToUpper = "POLYLINE" Then
-                    If chkPolyLines.Checked Then ConvertSingleDXFPolyLine(iPTcnt, iSTRcnt, sr, sw)
-                ElseIf sLine.Trim.ToUpper = "ENDSEC" Then
-                    bSec = False
+                ' The stream position runs ahead of the lines read because of buffering, so the value
+                ' is capped below Maximum.
+                iFilePos = CInt(sr.BaseStream.Position)
+                If iFilePos < ProgressBar.Maximum Then ProgressBar.Value = iFilePos
+                iCnt += 1
+                If iCnt > 100 Then
+                    iCnt = 0
+                    pauseForSecs(0.1)
                 End If
-            End If
-            ' The stream position runs ahead of the lines read because of buffering, so the value
-            ' is capped below Maximum.
-            iFilePos = CInt(sr.BaseStream.Position)
-            If iFilePos < ProgressBar.Maximum Then ProgressBar.Value = iFilePos
-            iCnt += 1
-            If iCnt > 100 Then
-                iCnt = 0
-                pauseForSecs(0.1)
-            End If
-        Loop
-
-        sr.Close()
-        sw.Close()
+            Loop
+        Finally
+            ' Released on an error too, so the drawing and its output are not left locked.
+            sr.Close()
+            If sw IsNot Nothing Then sw.Close()
+        End Try
 
         ProgressBar.Value = ProgressBar.Maximum
         lblProgressTitle.Text = "Conversion Complete"
