@@ -151,7 +151,6 @@ Public Class frmMain
     Private Function ConvertSingleDXFPoint(ByRef iPtNum As Int32, sr As StreamReader, sw As StreamWriter) As Boolean
         Dim sCode As String
         Dim sValue As String
-        Dim sLine As String = ""
         Dim dPT As New dPT3d
         Dim sLayer As String = "PNT"
 
@@ -183,7 +182,6 @@ Public Class frmMain
     Private Function ConvertSingleDXFCircle(ByRef iPtNum As Int32, sr As StreamReader, sw As StreamWriter) As Boolean
         Dim sCode As String
         Dim sValue As String
-        Dim sLine As String = ""
         Dim dPT As New dPT3d
         Dim sLayer As String = "CIR"
 
@@ -211,7 +209,6 @@ Public Class frmMain
     Private Function ConvertSingleDXFLWPolyLine(ByRef iPtNum As Int32, ByRef iStrNum As Int32, sr As StreamReader, sw As StreamWriter) As Boolean
         Dim sCode As String
         Dim sValue As String
-        Dim sLine As String = ""
         Dim dPT As New dPT3d
         Dim dPTs As New List(Of dPT3d)
         Dim sLayer As String = "STR"
@@ -253,7 +250,6 @@ Public Class frmMain
     Private Function ConvertSingleDXFPolyLine(ByRef iPtNum As Int32, ByRef iStrNum As Int32, sr As StreamReader, sw As StreamWriter) As Boolean
         Dim sCode As String
         Dim sValue As String
-        Dim sLine As String = ""
         Dim dPT As New dPT3d
         Dim dPTs As New List(Of dPT3d)
         Dim sHandle As String
@@ -343,7 +339,6 @@ Public Class frmMain
                         bSec = True
                     End If
                 Else
-                    Dim sLayer As String = ""
                     If sLine.Trim.ToUpper = "POINT" Then
                         If chkPoints.Checked Then ConvertSingleDXFPoint(iPTcnt, sr, sw)
                     ElseIf sLine.Trim.ToUpper = "CIRCLE" Then
